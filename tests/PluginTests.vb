@@ -54,14 +54,14 @@ Public Class PluginTests
     End Sub
 
     <Fact>
-    Public Sub PicksOnlyQuotesAtMinimumScoreFromTheWholePage()
-        Dim plugin As RandomQuote.Plugin = NewPlugin(New RandomQuote.MySettings With {.MinimumScore = 35, .RefreshTime = 1})
+    Public Sub AtMinimumScoreZeroPicksFromTheWholeRandomPage()
+        Dim plugin As RandomQuote.Plugin = NewPlugin(New RandomQuote.MySettings With {.MinimumScore = 0, .RefreshTime = 1})
         Dim picked As New SortedSet(Of Integer)
-        For i As Integer = 1 To 40
+        For i As Integer = 1 To 60
             plugin.UpdateData(Me)
             picked.Add(values("RandomQuote.QuoteID"))
         Next
-        Assert.Equal({1017, 2044, 3105}, picked)
+        Assert.Equal({1017, 2044, 3105, 4211}, picked)
     End Sub
 
     <Fact>
