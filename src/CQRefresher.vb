@@ -252,18 +252,20 @@ Public Class Plugin
 
             Dim myWebResponse As System.Net.WebResponse
             myWebResponse = myWebRequest.GetResponse()
-            Dim ReceiveStream As System.IO.Stream
-            ReceiveStream = myWebResponse.GetResponseStream()
+            Using myWebResponse
+                Dim ReceiveStream As System.IO.Stream
+                ReceiveStream = myWebResponse.GetResponseStream()
 
-            Dim sr As New System.IO.StreamReader(ReceiveStream)
+                Dim sr As New System.IO.StreamReader(ReceiveStream)
 
-            strURL = sr.ReadToEnd
-            ' The reader is closed before the stream and the response it reads from.
-            sr.Close()
-            ReceiveStream.Close()
-            myWebResponse.Close()
+                strURL = sr.ReadToEnd
+                ' The reader is closed before the stream and the response it reads from.
+                sr.Close()
+                ReceiveStream.Close()
+                myWebResponse.Close()
 
-            Return strURL
+                Return strURL
+            End Using
         Catch ex As Exception
             Return ""
         End Try
