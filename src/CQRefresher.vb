@@ -111,8 +111,6 @@ Public Class Plugin
         '    It is a special group defined by the PluginGroup class
         '    You can use a string for your own groups
 
-        Dim settings As MySettings = _settings
-
         'register the variable, the first parameter "Group" is defined in the abstract class
         ds.RegisterVariable(Group, "RandomQuote.QuoteID", "RandomQuote\QuoteID")
         ds.RegisterVariable(Group, "RandomQuote.QuoteScore", "RandomQuote\QuoteScore")
