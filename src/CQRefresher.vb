@@ -243,7 +243,7 @@ Public Class Plugin
     Function ReadURL(ByVal strLocation As String) As String
         Try
             'this is all .Net code
-            Dim strURL As String
+            Dim strPage As String
             Dim myUri As New Uri(strLocation)
             Dim myWebRequest As System.Net.WebRequest
             myWebRequest = System.Net.WebRequest.Create(myUri)
@@ -256,13 +256,13 @@ Public Class Plugin
 
                 Dim sr As New System.IO.StreamReader(ReceiveStream)
 
-                strURL = sr.ReadToEnd
+                strPage = sr.ReadToEnd
                 ' The reader is closed before the stream and the response it reads from.
                 sr.Close()
                 ReceiveStream.Close()
                 myWebResponse.Close()
 
-                Return strURL
+                Return strPage
             End Using
         Catch ex As Exception
             Return ""
